@@ -28,7 +28,6 @@ Public Class frmMain
             editorsByComms = New Dictionary(Of Integer, EditorRecord)
 
             Dim panel1 As SplitterPanel = SplitContainer.Panel1
-            Dim panel2 As SplitterPanel = SplitContainer.Panel2
 
             controller = New DorvoZa.OOPCv3.Controller(Me, Sub()
                                                                  ob = New AzDOCommon.ObjectBrowser()
