@@ -82,8 +82,7 @@ Public Class frmMain
                 editorsByComms.Add(rec.CommId, rec)
                 editors.Add(e.Id, rec)
 
-                Dim executingAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-                control.SetupComm(executingAsm, Me, GetType(AzDOCommon.ObjectEditorChromium), New DorvoZa.OOPCv3.RemoteProperty() {},
+                control.SetupComm(System.Reflection.Assembly.GetExecutingAssembly(), Me, GetType(AzDOCommon.ObjectEditorChromium), New DorvoZa.OOPCv3.RemoteProperty() {},
                          Sub()
                              ' Runs once the remote side is set up, passing the item's id, url and
                              ' cache path. A failure is only reported; the tab stays open.
